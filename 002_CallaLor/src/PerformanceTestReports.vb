@@ -35,7 +35,7 @@ Friend Class PerformanceTestReports
 
             Try
 
-                strResult = GetReport(mfrmParent.cboDatabaseName.Text, mfrmParent.txtReportName.Text, ReportClient.ReportClient.EnumReportFormat.rfWebPage, mfrmParent.txtReportQueryString.Text)
+                strResult = GetReport(mfrmParent.cboDatabaseName.Text, mfrmParent.txtReportName.Text, ReportClient.ReportClient.EnumReportFormat.cyvetoReportFormatHTML, mfrmParent.txtReportQueryString.Text)
 
             Catch ex As Exception
 

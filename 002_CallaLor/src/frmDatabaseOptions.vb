@@ -122,7 +122,7 @@ Partial Friend Class frmDatabaseOptions
         SetDirty()
 
     End Sub
-    Private Sub chkSMTPReset_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkSMTPReset_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSMTPReset.CheckedChanged
         SetDirty()
     End Sub
 

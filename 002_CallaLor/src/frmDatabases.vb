@@ -113,4 +113,54 @@ Partial Public Class frmDatabases
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         Me.Close()
     End Sub
+    ''' <summary>
+    ''' Reloads the grid from the settings. The reports processed come from the running service,
+    ''' and stay blank when it can't be reached.
+    ''' </summary>
+    Private Sub RefreshDatabases()
+        Dim rs As New ReportSetting()
+        Dim server As ReportServer = CType(Activator.GetObject(GetType(ReportServer), "tcp://localhost:7985/ReportServer"), ReportServer)
+
+        dtDatabases.Rows.Clear()
+        Try
+            For Each strName As String In rs.GetDatabases()
+                Dim db As ReportDatabase = rs.GetDatabase(strName)
+                Dim strProcessed As String = ""
+                Try
+                    strProcessed = server.GetReportCount(strName).ToString()
+                Catch
+                End Try
+                dtDatabases.Rows.Add(New Object() {db.DatabaseName, db.Enabled, strProcessed, db.URLPath})
+            Next
+        Catch ex As Exception
+            MessageBox.Show("There was an error refreshing the databases", "Error!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+
+        ' The check box and link label column styles hold one control per row, so each refresh
+        ' removes the last one's controls and builds the styles anew.
+        Dim helper As New AdvancedColumnStyles.AdvancedColumnStylesHelper()
+        helper.ClearDatagridControls(dgDatabases)
+        Dim ts As New DataGridTableStyle()
+        ts.MappingName = dtDatabases.TableName
+        Dim colName As New DataGridTextBoxColumn()
+        colName.MappingName = "Database Name"
+        colName.HeaderText = "Database Name"
+        colName.Width = 120
+        Dim colEnabled As New AdvancedColumnStyles.DataGridCheckBoxColumnStyle(dtDatabases, "Enabled")
+        colEnabled.MappingName = "Enabled"
+        colEnabled.HeaderText = "Enabled"
+        colEnabled.Width = 60
+        Dim colProcessed As New DataGridTextBoxColumn()
+        colProcessed.MappingName = "Processed"
+        colProcessed.HeaderText = "Processed"
+        colProcessed.Width = 70
+        Dim colURL As New AdvancedColumnStyles.DataGridLinkedLableColumnStyle(dtDatabases, "URL to Webpage", "URL to Webpage")
+        colURL.MappingName = "URL to Webpage"
+        colURL.HeaderText = "URL to Webpage"
+        colURL.Width = 160
+        ts.GridColumnStyles.AddRange(New DataGridColumnStyle() {colName, colEnabled, colProcessed, colURL})
+        dgDatabases.TableStyles.Clear()
+        dgDatabases.TableStyles.Add(ts)
+        dgDatabases.DataSource = dtDatabases
+    End Sub
 End Class

@@ -49,7 +49,7 @@ Friend Class frmOptionsApp
     End Sub
 
 
-    Private Sub ddPSPrinter_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ddPSPrinter_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ddPSPrinter.SelectedIndexChanged
         SetDirty()
         bolRestartService = True
     End Sub

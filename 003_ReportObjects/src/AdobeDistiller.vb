@@ -3,7 +3,7 @@ Imports System.Environment
 
 Public Class AdobeDistiller
 
-    Private WithEvents pdfDist As PdfDistiller
+    Private WithEvents pdfDist As ACRODISTXLib.PdfDistiller
     Private bolWorking As Boolean = False
     Private bolSuccessful As Boolean = True
     Public Function FileToPDF(ByVal strInputFile As String, ByVal strOutputFile As String, ByVal strJobOptions As String) As Boolean
