@@ -80,8 +80,12 @@ Friend Class PerformanceTestTimer
             Catch
                 'wait till it get's settled down
             End Try
-            'Wait for half a sec
-            Threading.Thread.Sleep(500)
+            'Wait for half a sec; Stop interrupts the wait, and that ends the sampling.
+            Try
+                Threading.Thread.Sleep(500)
+            Catch ex As Threading.ThreadInterruptedException
+                Exit Do
+            End Try
 
             ' Checked only after the sleep, so stopping can take up to half a second.
             If mfrmParent.mStopLoop = True Then

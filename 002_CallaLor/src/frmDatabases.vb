@@ -121,7 +121,10 @@ Partial Public Class frmDatabases
         Dim rs As New ReportSetting()
         Dim server As ReportServer = CType(Activator.GetObject(GetType(ReportServer), "tcp://localhost:7985/ReportServer"), ReportServer)
 
-        dtDatabases.Rows.Clear()
+        ' The column styles hold one control per row that they were built with, so each refresh
+        ' binds a new table, with new styles, and the last refresh's go first.
+        dgDatabases.TableStyles.Clear()
+        dtDatabases = dtDatabases.Clone()
         Try
             For Each strName As String In rs.GetDatabases()
                 Dim db As ReportDatabase = rs.GetDatabase(strName)
@@ -136,8 +139,6 @@ Partial Public Class frmDatabases
             MessageBox.Show("There was an error refreshing the databases", "Error!", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
-        ' The check box and link label column styles hold one control per row, so each refresh
-        ' removes the last one's controls and builds the styles anew.
         Dim helper As New AdvancedColumnStyles.AdvancedColumnStylesHelper()
         helper.ClearDatagridControls(dgDatabases)
         Dim ts As New DataGridTableStyle()
@@ -159,7 +160,6 @@ Partial Public Class frmDatabases
         colURL.HeaderText = "URL to Webpage"
         colURL.Width = 160
         ts.GridColumnStyles.AddRange(New DataGridColumnStyle() {colName, colEnabled, colProcessed, colURL})
-        dgDatabases.TableStyles.Clear()
         dgDatabases.TableStyles.Add(ts)
         dgDatabases.DataSource = dtDatabases
     End Sub

@@ -50,9 +50,9 @@ Public Class ReportSetting
             Return rec
         End Get
         Set(ByVal Value As PrinterSettings.aht_tagDeviceRec)
-            WriteValue(Registry.LocalMachine, ProductKey, "PostScriptPrinterName", Convert.ToString(Value.drDeviceName))
-            WriteValue(Registry.LocalMachine, ProductKey, "PostScriptPrinterDriver", Convert.ToString(Value.drDriverName))
-            WriteValue(Registry.LocalMachine, ProductKey, "PostScriptPrinterPort", Convert.ToString(Value.drPort))
+            WriteValue(Registry.LocalMachine, ProductKey, "PostScriptPrinterName", Value.drDeviceName & "")
+            WriteValue(Registry.LocalMachine, ProductKey, "PostScriptPrinterDriver", Value.drDriverName & "")
+            WriteValue(Registry.LocalMachine, ProductKey, "PostScriptPrinterPort", Value.drPort & "")
         End Set
     End Property
 

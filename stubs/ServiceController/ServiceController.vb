@@ -39,7 +39,7 @@ Public Class ServiceController
         Using key As RegistryKey = Registry.LocalMachine.CreateSubKey(ServicesKey & "\" & args(1))
             key.SetValue("DisplayName", args(1))
             key.SetValue("ImagePath", Path.GetFullPath(args(2)))
-            key.SetValue("Start", 3)
+            If key.GetValue("Start") Is Nothing Then key.SetValue("Start", 3)
             key.Flush()
         End Using
         Return 0
