@@ -16,10 +16,7 @@ Public Class ColumnStylesTests
         grid.DataSource = dtTable
         frm.Controls.Add(grid)
         frm.Show()
-        For i As Integer = 1 To 20
-            Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        Next
+        Pump(500)
         Return grid
     End Function
 
@@ -31,15 +28,89 @@ Public Class ColumnStylesTests
         Dim col As New DataGridCheckBoxColumnStyle(dt, "Done")
         col.MappingName = "Done"
         Dim grid As DataGrid = MakeGrid(dt, col)
-        Process.Start("import", "-window root /tmp/shot1.png").WaitForExit()
-        Dim boxes = grid.Controls.OfType(Of DataGridCheckBox)().ToList()
+        Dim boxes As List(Of DataGridCheckBox) = grid.Controls.OfType(Of DataGridCheckBox)().ToList()
         Assert.Equal(2, boxes.Count)
-        Console.WriteLine("cur " & grid.CurrentCell.RowNumber & "," & grid.CurrentCell.ColumnNumber & " " & boxes(0).Visible & boxes(0).Bounds.ToString())
+        Assert.True(boxes(1).Visible AndAlso boxes(1).Checked)
+        Assert.True(grid.GetCellBounds(1, 0).Contains(boxes(1).Bounds))
         boxes(0).Checked = True
-        grid.CurrentCell = New DataGridCell(0, 0)
+        grid.CurrentCell = New DataGridCell(1, 0)
+        Assert.Equal(True, dt.Rows(0)("Done"))
+        grid.FindForm().Close()
+    End Sub
+
+    Private Function ComboGrid(ByVal bolShowAll As Boolean, ByRef dt As DataTable) As DataGrid
+        dt = New DataTable("T")
+        dt.Columns.Add("Owner", GetType(String))
+        dt.Rows.Add("Ann")
+        dt.Rows.Add("Bob")
+        Dim dtOwners As New DataTable("Owners")
+        dtOwners.Columns.Add("Name", GetType(String))
+        dtOwners.Rows.Add("Ann")
+        dtOwners.Rows.Add("Bob")
+        dtOwners.Rows.Add("Cy")
+        Dim col As New DataGridComboBoxColumnStyle(dt, dtOwners, "Name", "Owner")
+        col.MappingName = "Owner"
+        col.ShowAll = bolShowAll
+        Return MakeGrid(dt, col)
+    End Function
+
+    <Fact()> Public Sub ComboChoiceReachesTableOnCommit()
+        Dim dt As DataTable = Nothing
+        Dim grid As DataGrid = ComboGrid(False, dt)
+        Dim combos As List(Of DataGridComboBox) = grid.Controls.OfType(Of DataGridComboBox)().ToList()
+        Assert.Equal(3, combos(0).Items.Count)
+        Assert.True(combos(0).Visible)
+        Assert.False(combos(1).Visible)
+        Assert.Equal("Ann", combos(0).Text)
+        combos(0).SelectedIndex = 2
+        grid.CurrentCell = New DataGridCell(1, 0)
+        Assert.Equal("Cy", dt.Rows(0)("Owner"))
+        Assert.False(combos(0).Visible)
+        grid.FindForm().Close()
+    End Sub
+
+    <Fact()> Public Sub ShowAllKeepsEveryComboShown()
+        Dim dt As DataTable = Nothing
+        Dim grid As DataGrid = ComboGrid(True, dt)
         grid.CurrentCell = New DataGridCell(1, 0)
         Application.DoEvents()
-        Assert.Equal(True, dt.Rows(0)("Done"))
+        Assert.All(grid.Controls.OfType(Of DataGridComboBox)(), Sub(c) Assert.True(c.Visible))
+        Assert.Equal("Bob", grid.Controls.OfType(Of DataGridComboBox)()(1).Text)
+        grid.FindForm().Close()
+    End Sub
+
+    <Fact()> Public Sub LinkLabelHoldsItsCellText()
+        Dim dt As New DataTable("T")
+        dt.Columns.Add("Link", GetType(String))
+        dt.Rows.Add("http://localhost/a")
+        dt.Rows.Add(DBNull.Value)
+        Dim col As New DataGridLinkedLableColumnStyle(dt, "Link", "Link")
+        col.MappingName = "Link"
+        Dim grid As DataGrid = MakeGrid(dt, col)
+        Dim links As List(Of DataGridLinkLable) = grid.Controls.OfType(Of DataGridLinkLable)().ToList()
+        Assert.Equal("http://localhost/a", links(0).Text)
+        Assert.True(links(0).Visible)
+        Assert.Equal(grid.GetCellBounds(0, 0), links(0).Bounds)
+        Assert.Equal(col.NullText, links(1).Text)
+        grid.FindForm().Close()
+    End Sub
+
+    <Fact()> Public Sub ClearDatagridControlsKeepsOnlyTheScrollBars()
+        Dim dt As New DataTable("T")
+        dt.Columns.Add("Done", GetType(Boolean))
+        For i As Integer = 1 To 30
+            dt.Rows.Add(True)
+        Next
+        Dim col As New DataGridCheckBoxColumnStyle(dt, "Done")
+        col.MappingName = "Done"
+        col.Width = 600
+        Dim grid As DataGrid = MakeGrid(dt, col)
+        Dim scrollBars As Control() = New String() {"HorizScrollBar", "VertScrollBar"}.Select(Function(p) CType(GetType(DataGrid).GetProperty(p, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(grid, Nothing), Control)).ToArray()
+        Assert.Equal(30, grid.Controls.OfType(Of DataGridCheckBox)().Count())
+        Dim helper As New AdvancedColumnStylesHelper()
+        helper.ClearDatagridControls(grid)
+        Assert.Empty(grid.Controls.OfType(Of DataGridCheckBox)())
+        Assert.All(scrollBars, Sub(c) Assert.Same(grid, c.Parent))
         grid.FindForm().Close()
     End Sub
 

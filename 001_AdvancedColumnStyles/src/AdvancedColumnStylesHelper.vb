@@ -16,19 +16,18 @@ Public Class AdvancedColumnStylesHelper
 
 		' Enumerate through controls
 		ienum = dgGrid.Controls.GetEnumerator()
-		' The scrollbars must be found before the Clear below, which removes every child, the
-		' grid's own scrollbars included.
+		' The scrollbars must be found before the removal below.
 		While ienum.MoveNext()
 			If Not CType(ienum.Current, Control) Is Nothing Then
 
-				' Only an exact type name matches, so scrollbar subclasses are not kept. If
-				' several match, the last one found wins.
-				If CType(ienum.Current, Control).GetType().ToString() = "System.Windows.Forms.HScrollBar" Then
+				' Subclasses match too, as the grid's own scrollbars are under Mono. If several
+				' match, the last one found wins.
+				If TypeOf ienum.Current Is HScrollBar Then
 					' Get a reference to the original horizontal scrollbar control
 					sb = CType(ienum.Current, HScrollBar)
 				End If
 
-				If CType(ienum.Current, Control).GetType().ToString() = "System.Windows.Forms.VScrollBar" Then
+				If TypeOf ienum.Current Is VScrollBar Then
 					' Get a reference to the original vertical scrollbar
 					ssb = CType(ienum.Current, VScrollBar)
 				End If
@@ -37,12 +36,11 @@ Public Class AdvancedColumnStylesHelper
 
 		End While
 
-		' Clears all of the controls
-		dgGrid.Controls.Clear()
-
-		' Re-add the scrollbar controls
-		dgGrid.Controls.Add(sb)
-		dgGrid.Controls.Add(ssb)
+		' Removes every control but the scrollbars. Clearing them all and adding the scrollbars back
+		' never ends under Mono, whose grid puts a removed scrollbar straight back.
+		For Each ctl As Control In dgGrid.Controls.Cast(Of Control)().ToArray()
+			If ctl IsNot sb AndAlso ctl IsNot ssb Then dgGrid.Controls.Remove(ctl)
+		Next
 	End Sub
 
 End Class

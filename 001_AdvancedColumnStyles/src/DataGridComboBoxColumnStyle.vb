@@ -120,6 +120,7 @@ Public Class DataGridComboBoxColumnStyle
             Next
         Else
             ComboBoxes(RowNum).Bounds = Bounds
+            ComboBoxes(RowNum).Visible = True
             For j As Integer = 0 To ComboBoxes(RowNum).Items.Count - 1
                 If Me.ComboBoxes(RowNum).GetItemText(ComboBoxes(RowNum).Items(j)) = GetText(GetColumnValueAtRow(Source, RowNum)) Then
                     Me.ComboBoxes(RowNum).SelectedItem = ComboBoxes(RowNum).Items(j)
