@@ -52,6 +52,18 @@ Public Module Harness
         Return db
     End Function
 
+    Public Function Ended(ByVal intProcessId As Integer) As Boolean
+        For i As Integer = 1 To 50
+            Try
+                If Process.GetProcessById(intProcessId).HasExited Then Return True
+            Catch ex As ArgumentException
+                Return True
+            End Try
+            Threading.Thread.Sleep(100)
+        Next
+        Return False
+    End Function
+
     Public Sub RegisterService()
         Assert.Equal(0, RunTool("ServiceController.exe", "create", ServiceName, Path.Combine(Bin, "ReportHost.exe")))
     End Sub

@@ -27,6 +27,9 @@ Public Class ServiceFixture
         RegisterService()
         PostScriptFile = Path.Combine(NewFolder("print"), "out.ps")
         Assert.Equal(0, RunTool("AddPrinter.exe", "PostScript Printer", PostScriptFile))
+        Dim recOther As New PrinterSettings.aht_tagDeviceRec()
+        recOther.drDeviceName = "Other"
+        Call New PrinterSettings().SetDefaultPrinter(recOther)
         Dim rs As New ReportSetting()
         rs.PostScriptOutputFile = PostScriptFile
         rs.PostScriptPrinter = New PrinterSettings().GetPrinter("PostScript Printer")
@@ -76,20 +79,9 @@ Public Class ServiceTests
         Return Assert.ThrowsAny(Of Exception)(action).Message
     End Function
 
-    Private Function Ended(ByVal intProcessId As Integer) As Boolean
-        For i As Integer = 1 To 50
-            Try
-                If Process.GetProcessById(intProcessId).HasExited Then Return True
-            Catch ex As ArgumentException
-                Return True
-            End Try
-            Threading.Thread.Sleep(100)
-        Next
-        Return False
-    End Function
-
     <Fact()> Public Sub StartLoadsDatabasesAndReportsTheOneThatFailed()
         Assert.Equal("Access Reporter - Running", mFixture.StartStatus)
+        Assert.Equal("PostScript Printer", New PrinterSettings().GetDefaultPrinter().drDeviceName)
         Assert.Contains(mFixture.StartMessages, Function(m) m.Contains("Please check your event viewer"))
         Assert.Equal("MSACCESS", Process.GetProcessById(rc.GetDatabaseID("Sales")).ProcessName)
         Dim strLog As String = String.Join("", Directory.GetFiles(Environment.GetEnvironmentVariable("MONO_EVENTLOG_TYPE").Substring(6), "*.log", SearchOption.AllDirectories).Select(Function(f) File.ReadAllText(f)))
