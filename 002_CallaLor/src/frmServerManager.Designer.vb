@@ -176,9 +176,9 @@ Partial Class frmServerManager
 		'
 		'llCheckForUpdate
 		'
-		Me.llCheckForUpdate.Location = New System.Drawing.Point(224, 168)
+		Me.llCheckForUpdate.Location = New System.Drawing.Point(184, 168)
 		Me.llCheckForUpdate.Name = "llCheckForUpdate"
-		Me.llCheckForUpdate.Size = New System.Drawing.Size(120, 16)
+		Me.llCheckForUpdate.Size = New System.Drawing.Size(160, 16)
 		Me.llCheckForUpdate.TabIndex = 5
 		Me.llCheckForUpdate.TabStop = True
 		Me.llCheckForUpdate.Text = "Check for update"

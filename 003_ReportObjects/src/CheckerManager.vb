@@ -82,15 +82,20 @@ Public MustInherit Class Checker
     Private Declare Auto Function GetWindowText Lib "user32" (ByVal hWnd As IntPtr, ByVal lpString As StringBuilder, ByVal nMaxCount As Integer) As Integer
     Private Declare Auto Function SendMessage Lib "user32" (ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
 
-    Protected MustOverride ReadOnly Property DialogTitle() As String
-    Protected MustOverride ReadOnly Property AnswerButton() As String
+    Private mstrDialogTitle As String
+    Private mstrAnswerButton As String
+
+    Protected Sub New(ByVal strDialogTitle As String, ByVal strAnswerButton As String)
+        mstrDialogTitle = strDialogTitle
+        mstrAnswerButton = strAnswerButton
+    End Sub
 
     ''' <summary>
     ''' Answers the dialog and returns its message, or Nothing when it isn't shown.
     ''' </summary>
     Friend Function Resolve(ByVal parentHwnd As IntPtr) As String
         Try
-            Dim hDialog As IntPtr = FindWindow("#32770", DialogTitle)
+            Dim hDialog As IntPtr = FindWindow("#32770", mstrDialogTitle)
             If hDialog = IntPtr.Zero Then Return Nothing
             If parentHwnd <> IntPtr.Zero AndAlso GetWindow(hDialog, GW_OWNER) <> parentHwnd Then Return Nothing
             Dim sbMessage As New StringBuilder(1024)
@@ -99,7 +104,7 @@ Public MustInherit Class Checker
                 GetWindowText(hText, sbMessage, sbMessage.Capacity)
                 hText = FindWindowEx(hDialog, hText, "Static", Nothing)
             Loop
-            SendMessage(FindWindowEx(hDialog, IntPtr.Zero, "Button", AnswerButton), BM_CLICK, IntPtr.Zero, IntPtr.Zero)
+            SendMessage(FindWindowEx(hDialog, IntPtr.Zero, "Button", mstrAnswerButton), BM_CLICK, IntPtr.Zero, IntPtr.Zero)
             Return sbMessage.ToString()
         Catch ex As DllNotFoundException
             Return Nothing
@@ -115,16 +120,9 @@ End Class
 ''' </summary>
 Public Class CheckerVBError
     Inherits Checker
-    Protected Overrides ReadOnly Property DialogTitle() As String
-        Get
-            Return "Microsoft Visual Basic"
-        End Get
-    End Property
-    Protected Overrides ReadOnly Property AnswerButton() As String
-        Get
-            Return "&End"
-        End Get
-    End Property
+    Public Sub New()
+        MyBase.New("Microsoft Visual Basic", "&End")
+    End Sub
 End Class
 
 ''' <summary>
@@ -132,16 +130,9 @@ End Class
 ''' </summary>
 Public Class CheckerRunFirstTime
     Inherits Checker
-    Protected Overrides ReadOnly Property DialogTitle() As String
-        Get
-            Return "Microsoft Office Access Setup"
-        End Get
-    End Property
-    Protected Overrides ReadOnly Property AnswerButton() As String
-        Get
-            Return "OK"
-        End Get
-    End Property
+    Public Sub New()
+        MyBase.New("Microsoft Office Access Setup", "OK")
+    End Sub
 End Class
 
 ''' <summary>
@@ -149,16 +140,9 @@ End Class
 ''' </summary>
 Public Class CheckerSafeShutdown
     Inherits Checker
-    Protected Overrides ReadOnly Property DialogTitle() As String
-        Get
-            Return "Microsoft Office Access"
-        End Get
-    End Property
-    Protected Overrides ReadOnly Property AnswerButton() As String
-        Get
-            Return "&No"
-        End Get
-    End Property
+    Public Sub New()
+        MyBase.New("Microsoft Office Access", "&No")
+    End Sub
 End Class
 
 ''' <summary>
@@ -166,14 +150,7 @@ End Class
 ''' </summary>
 Public Class CheckerSecurity
     Inherits Checker
-    Protected Overrides ReadOnly Property DialogTitle() As String
-        Get
-            Return "Security Warning"
-        End Get
-    End Property
-    Protected Overrides ReadOnly Property AnswerButton() As String
-        Get
-            Return "&Open"
-        End Get
-    End Property
+    Public Sub New()
+        MyBase.New("Security Warning", "&Open")
+    End Sub
 End Class
