@@ -71,8 +71,18 @@ Public Class ManagerTests
         End Using
     End Sub
 
-    <Fact()> Public Sub AboutUpdateAndTrayOpen()
-        Dim frm As frmServerManager = ShowManager()
+    <Fact()> Public Sub StartWithValidDatabasesAboutUpdateAndTrayOpen()
+        Dim rs As New ReportSetting()
+        Dim gone As ReportDatabase = rs.GetDatabase("Gone")
+        gone.Enabled = False
+        rs.SetDatabase(gone)
+        Dim frm As frmServerManager
+        Using startup As New Dialogs()
+            frm = ShowManager(startup)
+            Assert.Empty(startup.Messages)
+        End Using
+        gone.Enabled = True
+        rs.SetDatabase(gone)
         Using dialogs As New Dialogs()
             frm.MenuItemAbout.PerformClick()
             frm.MenuItemUpdate.PerformClick()
