@@ -74,8 +74,11 @@ Public Class ColumnStylesTests
         Dim grid As DataGrid = ComboGrid(True, dt)
         grid.CurrentCell = New DataGridCell(1, 0)
         Application.DoEvents()
-        Assert.All(grid.Controls.OfType(Of DataGridComboBox)(), Sub(c) Assert.True(c.Visible))
-        Assert.Equal("Bob", grid.Controls.OfType(Of DataGridComboBox)()(1).Text)
+        Dim combos As List(Of DataGridComboBox) = grid.Controls.OfType(Of DataGridComboBox)().ToList()
+        Assert.All(combos, Sub(c) Assert.True(c.Visible))
+        Assert.Equal(New String() {"Ann", "Bob"}, combos.Select(Function(c) c.Text))
+        combos(0).SelectedIndex = 2
+        Assert.Equal(New String() {"Cy", "Bob"}, combos.Select(Function(c) c.Text))
         grid.FindForm().Close()
     End Sub
 

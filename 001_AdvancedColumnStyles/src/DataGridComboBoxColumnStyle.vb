@@ -42,6 +42,8 @@ Public Class DataGridComboBoxColumnStyle
             ReDim ComboBoxes(DataSource.Rows.Count - 1)
             For i As Integer = 0 To DataSource.Rows.Count - 1
                 ComboBoxes(i) = New DataGridComboBox()
+                ' A binding context of its own, so each row's combo keeps its own position in ItemsSource.
+                ComboBoxes(i).BindingContext = New BindingContext()
                 ComboBoxes(i).DataSource = ItemsSource
                 ComboBoxes(i).DisplayMember = DisplayMember
                 'set state
