@@ -176,13 +176,12 @@ Partial Class frmServerManager
 		'
 		'llCheckForUpdate
 		'
-		Me.llCheckForUpdate.Location = New System.Drawing.Point(184, 168)
+		Me.llCheckForUpdate.Location = New System.Drawing.Point(240, 168)
 		Me.llCheckForUpdate.Name = "llCheckForUpdate"
-		Me.llCheckForUpdate.Size = New System.Drawing.Size(160, 16)
+		Me.llCheckForUpdate.Size = New System.Drawing.Size(104, 16)
 		Me.llCheckForUpdate.TabIndex = 5
 		Me.llCheckForUpdate.TabStop = True
 		Me.llCheckForUpdate.Text = "Check for update"
-		Me.llCheckForUpdate.TextAlign = System.Drawing.ContentAlignment.TopRight
 		'
 		'ntfyIc
 		'
