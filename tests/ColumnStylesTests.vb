@@ -38,7 +38,34 @@ Public Class ColumnStylesTests
         grid.FindForm().Close()
     End Sub
 
-    Private Function ComboGrid(ByVal bolShowAll As Boolean, ByRef dt As DataTable) As DataGrid
+    <Fact()> Public Sub CheckBoxesServeSortedLaterAndNullRows()
+        Dim dt As New DataTable("T")
+        dt.Columns.Add("Done", GetType(Boolean))
+        dt.Columns.Add("Name", GetType(String))
+        dt.Rows.Add(DBNull.Value, "c")
+        dt.Rows.Add(False, "b")
+        dt.Rows.Add(False, "a")
+        dt.DefaultView.Sort = "Name"
+        Using dialogs As New Dialogs()
+            Dim col As New DataGridCheckBoxColumnStyle(dt, "Done")
+            col.MappingName = "Done"
+            Dim grid As DataGrid = MakeGrid(dt, col)
+            Dim boxes As List(Of DataGridCheckBox) = grid.Controls.OfType(Of DataGridCheckBox)().ToList()
+            Assert.Equal(3, boxes.Count)
+            Assert.True(boxes(2).Visible)
+            boxes(0).Checked = True
+            grid.CurrentCell = New DataGridCell(1, 0)
+            Assert.Equal(New Object() {DBNull.Value, False, True}, dt.Rows.Cast(Of DataRow)().Select(Function(r) r("Done")))
+            dt.Rows.Add(True, "d")
+            Pump(300)
+            boxes = grid.Controls.OfType(Of DataGridCheckBox)().ToList()
+            Assert.True(boxes(3).Visible AndAlso boxes(3).Checked)
+            Assert.Empty(dialogs.Messages)
+            grid.FindForm().Close()
+        End Using
+    End Sub
+
+    Private Function ComboGrid(ByVal bolShowAll As Boolean, ByRef dt As DataTable, Optional ByVal strSort As String = "") As DataGrid
         dt = New DataTable("T")
         dt.Columns.Add("Owner", GetType(String))
         dt.Rows.Add("Ann")
@@ -51,6 +78,7 @@ Public Class ColumnStylesTests
         Dim col As New DataGridComboBoxColumnStyle(dt, dtOwners, "Name", "Owner")
         col.MappingName = "Owner"
         col.ShowAll = bolShowAll
+        dt.DefaultView.Sort = strSort
         Return MakeGrid(dt, col)
     End Function
 
@@ -69,6 +97,22 @@ Public Class ColumnStylesTests
         grid.FindForm().Close()
     End Sub
 
+    <Fact()> Public Sub ComboServesSortedNewAndEmptyTables()
+        Dim dt As DataTable = Nothing
+        Dim grid As DataGrid = ComboGrid(False, dt, "Owner DESC")
+        Dim combos As List(Of DataGridComboBox) = grid.Controls.OfType(Of DataGridComboBox)().ToList()
+        Assert.Equal("Bob", combos(0).Text)
+        combos(0).SelectedIndex = 2
+        grid.CurrentCell = New DataGridCell(2, 0)
+        Assert.Equal(New Object() {"Ann", "Cy"}, dt.Rows.Cast(Of DataRow)().Select(Function(r) r("Owner")))
+        Assert.True(grid.Controls.OfType(Of DataGridComboBox)().Last().Visible)
+        grid.FindForm().Close()
+        Dim dtEmpty As DataTable = dt.Clone()
+        Dim col As New DataGridComboBoxColumnStyle(dtEmpty, dt, "Owner", "Owner")
+        col.MappingName = "Owner"
+        MakeGrid(dtEmpty, col).FindForm().Close()
+    End Sub
+
     <Fact()> Public Sub ShowAllKeepsEveryComboShown()
         Dim dt As DataTable = Nothing
         Dim grid As DataGrid = ComboGrid(True, dt)
@@ -79,6 +123,9 @@ Public Class ColumnStylesTests
         Assert.Equal(New String() {"Ann", "Bob"}, combos.Select(Function(c) c.Text))
         combos(0).SelectedIndex = 2
         Assert.Equal(New String() {"Cy", "Bob"}, combos.Select(Function(c) c.Text))
+        combos(1).SelectedIndex = 0
+        grid.CurrentCell = New DataGridCell(0, 0)
+        Assert.Equal("Ann", dt.Rows(1)("Owner"))
         grid.FindForm().Close()
     End Sub
 
@@ -96,6 +143,33 @@ Public Class ColumnStylesTests
         Assert.Equal(grid.GetCellBounds(0, 0), links(0).Bounds)
         Assert.Equal(col.NullText, links(1).Text)
         grid.FindForm().Close()
+    End Sub
+
+    <Fact()> Public Sub RowControlsFollowScrollingAndLaterRows()
+        Dim dt As New DataTable("T")
+        dt.Columns.Add("Done", GetType(Boolean))
+        dt.Columns.Add("Link", GetType(String))
+        For i As Integer = 0 To 29
+            dt.Rows.Add(True, "http://localhost/" & i)
+        Next
+        Using dialogs As New Dialogs()
+            Dim colDone As New DataGridCheckBoxColumnStyle(dt, "Done")
+            colDone.MappingName = "Done"
+            Dim colLink As New DataGridLinkedLableColumnStyle(dt, "Link", "Link")
+            colLink.MappingName = "Link"
+            Dim grid As DataGrid = MakeGrid(dt, colDone, colLink)
+            dt.Rows.Add(True, "http://localhost/30")
+            grid.CurrentCell = New DataGridCell(30, 1)
+            Pump(300)
+            For Each controls As IEnumerable(Of Control) In New IEnumerable(Of Control)() {grid.Controls.OfType(Of DataGridCheckBox)(), grid.Controls.OfType(Of DataGridLinkLable)()}
+                Dim shown As Integer() = controls.Select(Function(c, i) If(c.Visible, i, -1)).Where(Function(i) i >= 0).ToArray()
+                Assert.Contains(30, shown)
+                Assert.All(shown, Sub(i) Assert.True(i >= 20, "row " & i & " is out of view"))
+            Next
+            Assert.Equal("http://localhost/30", grid.Controls.OfType(Of DataGridLinkLable)().Last().Text)
+            Assert.Empty(dialogs.Messages)
+            grid.FindForm().Close()
+        End Using
     End Sub
 
     <Fact()> Public Sub ClearDatagridControlsKeepsOnlyTheScrollBars()

@@ -43,4 +43,32 @@ Public Class AdvancedColumnStylesHelper
 		Next
 	End Sub
 
+	''' <summary>
+	''' Grows a column style's controls, one per row, up to RowNum, for rows added to the table after
+	''' the style was built; each new control starts hidden, as a child of the grid.
+	''' </summary>
+	Friend Shared Sub AddRowControls(Of T As {Control, New})(ByRef controls As T(), ByVal RowNum As Integer, ByVal dgGrid As DataGrid)
+		For i As Integer = controls.Length To RowNum
+			ReDim Preserve controls(i)
+			controls(i) = New T()
+			controls(i).Visible = False
+			dgGrid.Controls.Add(controls(i))
+		Next
+	End Sub
+
+	''' <summary>
+	''' Rows scrolled out of view are not painted again, so when the grid has scrolled since the
+	''' last paint (the first row's top has moved), every control is hidden and the grid repainted,
+	''' and the rows in view show theirs again. Returns True when that happened.
+	''' </summary>
+	Friend Shared Function HideOnScroll(ByVal controls As Control(), ByVal dgGrid As DataGrid, ByRef intFirstRowTop As Integer) As Boolean
+		If dgGrid.GetCellBounds(0, 0).Y = intFirstRowTop Then Return False
+		intFirstRowTop = dgGrid.GetCellBounds(0, 0).Y
+		For Each ctl As Control In controls
+			ctl.Visible = False
+		Next
+		dgGrid.Invalidate()
+		Return True
+	End Function
+
 End Class

@@ -19,6 +19,7 @@ Public Class DataGridCheckBoxColumnStyle
 
     Private _dataSource As DataTable
     Private _mappingName As String
+    Private _firstRowTop As Integer = 0
 
     'Constructor
     Sub New(ByRef DataSource As DataTable, ByVal MappingName As String)
@@ -29,14 +30,13 @@ Public Class DataGridCheckBoxColumnStyle
 
         Try
             ' One check box per row that exists at construction, and the array index is the row
-            ' number used everywhere below. An empty table gives an empty array.
+            ' number used everywhere below; rows added later get theirs when first painted.
             ReDim checkBoxes(DataSource.Rows.Count - 1)
             'default value fill
             For i As Integer = 0 To DataSource.Rows.Count - 1
                 checkBoxes(i) = New DataGridCheckBox
-                ' The cell value converts to Boolean implicitly. If a value can't convert, the
-                ' loop ends through the catch below, and later rows get no check box.
-                checkBoxes(i).Checked = DataSource.Rows(i).Item(_mappingName)
+                ' The cell value converts to Boolean implicitly; a null cell leaves the box unchecked.
+                checkBoxes(i).Checked = Not IsDBNull(DataSource.Rows(i).Item(_mappingName)) AndAlso DataSource.Rows(i).Item(_mappingName)
                 'default value
                 checkBoxes(i).Enabled = _Enabled
                 ' Enabled here always takes the initial False, because the property can't be set
@@ -61,9 +61,9 @@ Public Class DataGridCheckBoxColumnStyle
 
 
     Protected Overrides Function Commit(ByVal DataSource As System.Windows.Forms.CurrencyManager, ByVal RowNum As Integer) As Boolean
-        ' Written to the DataTable row by RowNum rather than through the CurrencyManager, so grid
-        ' row order must match table row order.
-        _dataSource.Rows(RowNum).Item(_mappingName) = checkBoxes(RowNum).Checked
+        ' Written through the CurrencyManager, so a sorted grid writes to the row that it shows.
+        AdvancedColumnStylesHelper.AddRowControls(checkBoxes, RowNum, DataGridTableStyle.DataGrid)
+        SetColumnValueAtRow(DataSource, RowNum, checkBoxes(RowNum).Checked)
 
         Try
             HideButton()
@@ -126,11 +126,16 @@ Public Class DataGridCheckBoxColumnStyle
 
     Protected Sub DrawControl(ByVal Bounds As Rectangle, ByVal RowNum As Integer, ByVal g As Graphics, ByVal Source As System.Windows.Forms.CurrencyManager)
         Try
-            g.FillRectangle(New SolidBrush(DataGridTableStyle.BackColor), Bounds)
+            Using brush As New SolidBrush(DataGridTableStyle.BackColor)
+                g.FillRectangle(brush, Bounds)
+            End Using
+            AdvancedColumnStylesHelper.AddRowControls(checkBoxes, RowNum, DataGridTableStyle.DataGrid)
+            AdvancedColumnStylesHelper.HideOnScroll(checkBoxes, DataGridTableStyle.DataGrid, _firstRowTop)
 
             ' Each paint reloads the box from the bound value, so a toggle only lasts once Commit
-            ' has written it back.
-            checkBoxes(RowNum).Checked = Me.GetColumnValueAtRow(Source, RowNum)
+            ' has written it back. A null cell shows unchecked.
+            Dim Value As Object = Me.GetColumnValueAtRow(Source, RowNum)
+            checkBoxes(RowNum).Checked = Not IsDBNull(Value) AndAlso Value
             'default value
             checkBoxes(RowNum).Enabled = _Enabled
 

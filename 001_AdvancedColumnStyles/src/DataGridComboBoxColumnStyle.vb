@@ -16,6 +16,9 @@ Public Class DataGridComboBoxColumnStyle
 
     Private _dataSource As DataTable
     Private _mappingName As String
+    Private _itemsSource As DataTable
+    Private _displayMember As String
+    Private _firstRowTop As Integer = 0
 
     ' Keep track whether the cell is painted for the first time
     ' either by new column inserted, show all is trigered 
@@ -35,10 +38,12 @@ Public Class DataGridComboBoxColumnStyle
 
         _dataSource = DataSource
         _mappingName = MappingName
+        _itemsSource = ItemsSource
+        _displayMember = DisplayMember
 
         Try
-            ' One combo box per row, indexed by row number. With no rows the array is empty, and
-            ' the width line after the Try throws to the caller.
+            ' One combo box per row, indexed by row number; the new-row line and rows added later
+            ' get theirs in AddComboBoxes.
             ReDim ComboBoxes(DataSource.Rows.Count - 1)
             For i As Integer = 0 To DataSource.Rows.Count - 1
                 ComboBoxes(i) = New DataGridComboBox()
@@ -62,7 +67,7 @@ Public Class DataGridComboBoxColumnStyle
         End Try
 
         'initial value
-        Me.Width = ComboBoxes(0).DropDownWidth + 25
+        Me.Width = New DataGridComboBox().DropDownWidth + 25
     End Sub
 
     Protected Overrides Sub Abort(ByVal RowNum As Integer)
@@ -78,16 +83,15 @@ Public Class DataGridComboBoxColumnStyle
 
     Protected Overrides Function Commit(ByVal DataSource As System.Windows.Forms.CurrencyManager, ByVal RowNum As Integer) As Boolean
         Dim visibleNode As Boolean = True
-        ' With ShowAll True, nothing is written back here. Otherwise only a visible combo box,
-        ' meaning the row being edited, is saved and then hidden.
-        If ShowAll = False Then
-            If ComboBoxes(RowNum).Visible = visibleNode Then
-                EndEdit()
-                ' The display text is stored rather than a value member, and Edit matches items by
-                ' that same text, written to the table by RowNum.
-                _dataSource.Rows(RowNum).Item(_mappingName) = ComboBoxes(RowNum).GetItemText(ComboBoxes(RowNum).SelectedItem)
-                ComboBoxes(RowNum).Visible = False
-            End If
+        ' Only a visible combo box, meaning the row being edited or, with ShowAll, any shown row, is
+        ' saved; without ShowAll it is then hidden.
+        AddComboBoxes(RowNum)
+        If ComboBoxes(RowNum).Visible = visibleNode Then
+            EndEdit()
+            ' The display text is stored rather than a value member, and Edit matches items by
+            ' that same text, written through the CurrencyManager to the row that the grid shows.
+            SetColumnValueAtRow(DataSource, RowNum, ComboBoxes(RowNum).GetItemText(ComboBoxes(RowNum).SelectedItem))
+            If ShowAll = False Then ComboBoxes(RowNum).Visible = False
         End If
 
         Try
@@ -108,6 +112,7 @@ Public Class DataGridComboBoxColumnStyle
 
     Protected Overrides Sub Edit(ByVal Source As System.Windows.Forms.CurrencyManager, ByVal RowNum As Integer, ByVal Bounds As System.Drawing.Rectangle, ByVal [ReadOnly] As Boolean, ByVal InstantText As String, ByVal CellIsVisible As Boolean)
         'Called when the cell enter Edit Mode
+        AddComboBoxes(RowNum)
         If Me.ShowAll = False Then
             'Set the combo box to the size of the cell and make it visible
             ComboBoxes(RowNum).Bounds = Bounds
@@ -136,7 +141,7 @@ Public Class DataGridComboBoxColumnStyle
     ''' </summary>
     Protected Overrides Function GetMinimumHeight() As Integer
         'End user cannot see
-        Return ComboBoxes(0).PreferredHeight + yMargin
+        Return New DataGridComboBox().PreferredHeight + yMargin
     End Function
 
 
@@ -162,6 +167,8 @@ Public Class DataGridComboBoxColumnStyle
     Protected Overrides Sub Paint(ByVal g As System.Drawing.Graphics, ByVal Bounds As System.Drawing.Rectangle, ByVal Source As System.Windows.Forms.CurrencyManager, ByVal RowNum As Integer, ByVal AlignToRight As Boolean)
         Dim visibleNode As Boolean = True
         If ShowAll = visibleNode Then
+            ' After a scroll every combo box is hidden and placed again as its row is painted.
+            If AdvancedColumnStylesHelper.HideOnScroll(ComboBoxes, DataGridTableStyle.DataGrid, _firstRowTop) Then FirstCall = True
             'first time each column creation shows empty rect not reflecting the content because at this stage
             'the controls aren't instantiated (combo box first call). Later first call doesn't happend because the rect is alredy instantiated 
             'from data source.
@@ -186,9 +193,13 @@ Public Class DataGridComboBoxColumnStyle
 
     Protected Sub DrawControl(ByVal Bounds As Rectangle, ByVal RowNum As Integer, ByVal g As Graphics, ByVal Source As System.Windows.Forms.CurrencyManager)
         Try
-            g.FillRectangle(New SolidBrush(DataGridTableStyle.BackColor), Bounds)
+            Using brush As New SolidBrush(DataGridTableStyle.BackColor)
+                g.FillRectangle(brush, Bounds)
+            End Using
             ' Text is drawn under the combo box, so it shows wherever the box is hidden.
-            g.DrawString(GetText(GetColumnValueAtRow(Source, RowNum)), DataGridTableStyle.DataGrid.Font, New SolidBrush(DataGridTableStyle.ForeColor), Bounds)
+            Using brush As New SolidBrush(DataGridTableStyle.ForeColor)
+                g.DrawString(GetText(GetColumnValueAtRow(Source, RowNum)), DataGridTableStyle.DataGrid.Font, brush, Bounds)
+            End Using
         Catch exception As Exception
             MsgBox("DataGridButton_ DrawControl")
         End Try
@@ -209,6 +220,21 @@ Public Class DataGridComboBoxColumnStyle
         Catch ex As Exception
             MsgBox(ex.Message, , "DataGridButton_ SetDataGridInColumn")
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Adds combo boxes up to RowNum, for the new-row line and rows added to the table after
+    ''' construction; the next ShowAll paint places them.
+    ''' </summary>
+    Private Sub AddComboBoxes(ByVal RowNum As Integer)
+        For i As Integer = ComboBoxes.Length To RowNum
+            AdvancedColumnStylesHelper.AddRowControls(ComboBoxes, i, DataGridTableStyle.DataGrid)
+            ComboBoxes(i).BindingContext = New BindingContext()
+            ComboBoxes(i).DataSource = _itemsSource
+            ComboBoxes(i).DisplayMember = _displayMember
+            ComboBoxes(i).Enabled = _Enabled
+            FirstCall = True
+        Next
     End Sub
 
     Protected Overrides Sub UpdateUI(ByVal Source As System.Windows.Forms.CurrencyManager, ByVal RowNum As Integer, ByVal InstantText As String)

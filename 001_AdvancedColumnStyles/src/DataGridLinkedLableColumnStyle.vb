@@ -14,6 +14,7 @@ Public Class DataGridLinkedLableColumnStyle
     ' in the column
     Private lnk() As DataGridLinkLable
     Private OldVal As String = String.Empty
+    Private _firstRowTop As Integer = 0
 
     ' Keep track of whether we are in edit mode
     Private InEdit As Boolean = False
@@ -23,8 +24,8 @@ Public Class DataGridLinkedLableColumnStyle
         MyBase.New()
 
         Try
-            ' One label per row that exists at construction, indexed by row number. An empty table
-            ' gives an empty array.
+            ' One label per row that exists at construction, indexed by row number; rows added
+            ' later get theirs when first painted.
             ReDim lnk(DataSource.Rows.Count - 1)
             For i As Integer = 0 To DataSource.Rows.Count - 1
                 lnk(i) = New DataGridLinkLable()
@@ -87,11 +88,11 @@ Public Class DataGridLinkedLableColumnStyle
         Dim CountLines As Integer = 0
         Dim Text As String = GetText(Value)
         While (CountNewLine <> -1)
-            ' VB strings have no escape sequences, so this searches for the three characters r,
-            ' backslash and n. The search starts at index 1, so a match at index 0 isn't counted.
-            CountNewLine = Text.IndexOf("r\n", CountNewLine + 1)
+            ' The search starts at index 1, so a line break at index 0 isn't counted.
+            CountNewLine = Text.IndexOf(vbCrLf, CountNewLine + 1)
             CountLines = CountLines + 1
         End While
+        Return FontHeight * CountLines + yMargin
     End Function
 
     Protected Overrides Function GetPreferredSize(ByVal g As System.Drawing.Graphics, ByVal Value As Object) As System.Drawing.Size
@@ -120,7 +121,11 @@ Public Class DataGridLinkedLableColumnStyle
 
     Protected Sub DrawControl(ByVal Bounds As Rectangle, ByVal RowNum As Integer, ByVal g As Graphics, ByVal Source As System.Windows.Forms.CurrencyManager)
         Try
-            g.FillRectangle(New SolidBrush(DataGridTableStyle.BackColor), Bounds)
+            Using brush As New SolidBrush(DataGridTableStyle.BackColor)
+                g.FillRectangle(brush, Bounds)
+            End Using
+            AdvancedColumnStylesHelper.AddRowControls(lnk, RowNum, DataGridTableStyle.DataGrid)
+            AdvancedColumnStylesHelper.HideOnScroll(lnk, DataGridTableStyle.DataGrid, _firstRowTop)
             ' Text is refreshed from the bound value on each paint, so a click opens the current
             ' cell text.
             lnk(RowNum).Text = Me.GetText(Me.GetColumnValueAtRow(Source, RowNum))
