@@ -92,12 +92,23 @@ Public Class ManagerTests
             frm.Visible = False
             frm.TBMOpen.PerformClick()
             Assert.True(frm.Visible)
+
+            Dim strViewer As String = Path.Combine(NewFolder(Path.Combine("root", "system32")), "eventvwr.msc")
+            File.WriteAllText(strViewer, "#!/bin/sh" & vbLf & "sleep 5" & vbLf)
+            Process.Start("chmod", "+x " & strViewer).WaitForExit()
+            Environment.SetEnvironmentVariable("systemroot", Path.Combine(Work, "root"))
+            Dim dtStart As DateTime = DateTime.Now
+            frm.MenuItemEventViewer.PerformClick()
+            Assert.True(DateTime.Now < dtStart.AddSeconds(3), "the event viewer blocked the manager")
             frm.Close()
         End Using
     End Sub
 
     <Fact()> Public Sub OptionsAreValidatedAndSaved()
         Dim rs As New ReportSetting()
+        Using key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Microsoft\Windows NT\CurrentVersion\Devices")
+            key.SetValue("Second Printer", "winspool," & Path.Combine(Work, "second.ps"))
+        End Using
         Dim frm As New frmOptionsApp()
         Try
             Using dialogs As New Dialogs(DialogResult.OK, DialogResult.No)
@@ -105,6 +116,9 @@ Public Class ManagerTests
                 Pump(300)
                 Assert.Contains("PostScript Printer", frm.ddPSPrinter.Items.Cast(Of String)())
                 Assert.False(frm.cmdApply.Enabled)
+                frm.ddPSPrinter.SelectedItem = "Second Printer"
+                Assert.True(frm.cmdApply.Enabled)
+                frm.ddPSPrinter.SelectedItem = "PostScript Printer"
                 frm.PDFGeneration.SelectedItem = "GhostScript"
                 frm.txtPSOutputFile.Text = ""
                 frm.cmdOK.PerformClick()
@@ -164,9 +178,11 @@ Public Class ManagerTests
             Assert.Contains(dialogs.Messages, Function(m) m.Contains("Database added"))
             Assert.Contains("Extra", GridNames(frm))
 
+            frm.cmdNewDatabase.PerformClick()
             ClickRow(frm.dgDatabases, GridNames(frm).IndexOf("Extra"))
             frm.cmdEditDatabase.PerformClick()
             Assert.Equal("50", OptionsWindow().txtMaxLimit.Text)
+            Assert.False(OptionsWindow().bolIsNewDatabase)
             OptionsWindow().cmdCancel.PerformClick()
             Pump(300)
 

@@ -52,6 +52,8 @@ Friend Class PerformanceTestReports
             System.Windows.Forms.Application.DoEvents()
 
             If mfrmParent.mStopLoop = True Then
+                ' Counted as a full run counts, so the message below shows every report run.
+                lngLoop = lngLoop + 1
                 Exit For
             End If
 
@@ -66,9 +68,9 @@ Friend Class PerformanceTestReports
         Dim tmFinish As Date = Now
         tsTimeTaken = tmFinish.Subtract(tmStart)
 
-        ' A full run leaves the counter one past the limit, so 10 runs end at 11 and show 10. Only
-        ' the minute and second parts are shown, so 1 h 5 min shows 5 Minutes.
-        MessageBox.Show("Done" & vbCrLf & vbCrLf & "Access Reporter processed " & (lngLoop - 1).ToString & " reports and the difference is " & mfrmParent.lblTotalMemoryDiff.Text & vbCrLf & vbCrLf & "Time Taken " & tsTimeTaken.Minutes.ToString() & " Minutes, " & tsTimeTaken.Seconds.ToString() & " Seconds.", "Reports Generated", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        ' A run leaves the counter one past the reports run, so 10 runs end at 11 and show 10. Hours
+        ' count as minutes, so 1 h 5 min shows 65 Minutes.
+        MessageBox.Show("Done" & vbCrLf & vbCrLf & "Access Reporter processed " & (lngLoop - 1).ToString & " reports and the difference is " & mfrmParent.lblTotalMemoryDiff.Text & vbCrLf & vbCrLf & "Time Taken " & Int(tsTimeTaken.TotalMinutes).ToString() & " Minutes, " & tsTimeTaken.Seconds.ToString() & " Seconds.", "Reports Generated", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
     End Sub
 

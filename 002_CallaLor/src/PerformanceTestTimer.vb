@@ -42,11 +42,13 @@ Friend Class PerformanceTestTimer
 
                 ' Bytes divided by 1024^2, so 52428800 bytes gives 50 MB.
                 mfrmParent.lblMemoryUsedEnd.Text = Math.Round(objProcess.WorkingSet / 1024 ^ 2, 2).ToString & " MB"
+                objProcess.Dispose()
 
                 'get total process memory
-                Dim myPerformanceCounter As New PerformanceCounter("MEMORY", "Committed Bytes")
-                ' This is system-wide committed memory, not just the database process.
-                mfrmParent.lblTotalMemoryUsedEnd.Text = Math.Round(myPerformanceCounter.RawValue / 1024 ^ 2, 2).ToString & " MB"
+                Using myPerformanceCounter As New PerformanceCounter("MEMORY", "Committed Bytes")
+                    ' This is system-wide committed memory, not just the database process.
+                    mfrmParent.lblTotalMemoryUsedEnd.Text = Math.Round(myPerformanceCounter.RawValue / 1024 ^ 2, 2).ToString & " MB"
+                End Using
 
                 'If this is the start then mark the start of it
                 If mfrmParent.lblTotalMemoryUsedStart.Text = "" And mfrmParent.lblMemoryUsedStart.Text = "" Then

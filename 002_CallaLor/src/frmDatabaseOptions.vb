@@ -168,6 +168,9 @@ Partial Friend Class frmDatabaseOptions
             Try
                 arrDatabases = objSetting.GetDatabases()
             Catch ex As Exception
+                ' Without the list no name can be checked, so nothing is added.
+                MessageBox.Show("There was an error reading the databases", "Error!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
             End Try
 
             Dim i As Integer = 0

@@ -32,6 +32,8 @@ Partial Public Class frmDatabases
     End Sub
     Private Sub cmdNewDatabase_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNewDatabase.Click
 
+        ' A window open on an existing database is closed first; its Closed handler clears the field.
+        If m_frmDatabaseOptions IsNot Nothing AndAlso Not m_frmDatabaseOptions.bolIsNewDatabase Then m_frmDatabaseOptions.Close()
         If m_frmDatabaseOptions Is Nothing Then
             m_frmDatabaseOptions = New frmDatabaseOptions
         End If
@@ -56,6 +58,9 @@ Partial Public Class frmDatabases
         End Try
 
         If strDatabaseSelected.Length > 0 Then
+            ' Only a window already open on this database is reused; one open for a new or another
+            ' database is closed first, and its Closed handler clears the field.
+            If m_frmDatabaseOptions IsNot Nothing AndAlso (m_frmDatabaseOptions.bolIsNewDatabase OrElse m_frmDatabaseOptions.strDatabaseName <> strDatabaseSelected) Then m_frmDatabaseOptions.Close()
             If m_frmDatabaseOptions Is Nothing Then
                 m_frmDatabaseOptions = New frmDatabaseOptions
             End If

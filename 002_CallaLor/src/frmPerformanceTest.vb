@@ -23,6 +23,8 @@ Public Class frmPerformanceTest
     End Sub
 
     Public mStopLoop As Boolean = False
+    ' Set once the saved settings are loaded; until then Close saves nothing over them.
+    Private bolSettingsLoaded As Boolean = False
     Private objThreadReports As Thread
     Private objThreadTimer As Thread
 
@@ -30,8 +32,8 @@ Public Class frmPerformanceTest
         Dim itemArray As ArrayList
         Dim xrs As New ReportSetting()
         Try
-            ' If the database list cannot be read, the saved settings are never loaded. Close then
-            ' saves the designer defaults over them, such as a run count of 50.
+            ' If the database list cannot be read, the saved settings are never loaded, and Close
+            ' leaves them as they are.
             itemArray = xrs.GetDatabases()
         Catch ex As Exception
             MessageBox.Show("There was an error refreshing the databases", "Error!", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -45,16 +47,19 @@ Public Class frmPerformanceTest
             txtReportQueryString.Text = .PerformanceReportQuery
             txtTimesToRun.Text = .PerformanceReportCount
         End With
+        bolSettingsLoaded = True
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
         Dim xrs As New ReportSetting()
-        With xrs
-            .PerformanceDatabase = cboDatabaseName.Text
-            .PerformanceReport = txtReportName.Text
-            .PerformanceReportQuery = txtReportQueryString.Text
-            .PerformanceReportCount = txtTimesToRun.Text
-        End With
+        If bolSettingsLoaded Then
+            With xrs
+                .PerformanceDatabase = cboDatabaseName.Text
+                .PerformanceReport = txtReportName.Text
+                .PerformanceReportQuery = txtReportQueryString.Text
+                .PerformanceReportCount = txtTimesToRun.Text
+            End With
+        End If
         Close()
     End Sub
 

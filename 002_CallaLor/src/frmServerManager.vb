@@ -203,9 +203,9 @@ Partial Friend Class frmServerManager
         Dim MyProcess As New Process
         MyProcess = Process.Start(System.Environment.GetEnvironmentVariable("systemroot") & "\system32\eventvwr.msc", "/s")
 
-        ' This blocks the UI thread until the event viewer closes, so the form does not repaint
-        ' and its timers do not tick meanwhile.
-        MyProcess.WaitForExit()
+        ' The viewer runs on its own, so the form keeps repainting and its timers keep ticking; only
+        ' the handle is released.
+        MyProcess.Dispose()
     End Sub
 
     Private Sub MenuItemExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemExit.Click
@@ -648,6 +648,7 @@ Partial Friend Class frmServerManager
     ''' leaves everything disabled.
     ''' </summary>
     Private Sub UpdateStatusOnButtonsIcons(ByVal Status As REPORTERSTATUS)
+        Dim oldIcon As Icon = ntfyIc.Icon
         Me.cmdStart.Enabled = False
         Me.cmdStop.Enabled = False
         Me.lblStart.Enabled = False
@@ -706,6 +707,8 @@ Partial Friend Class frmServerManager
                 Me.lblStart.Enabled = True
 
         End Select
+        ' The icon shown before is released.
+        If oldIcon IsNot Nothing Then oldIcon.Dispose()
     End Sub
 
     Public Shared Function GetLocalMachine() As String
