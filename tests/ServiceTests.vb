@@ -127,7 +127,10 @@ Public Class ServiceTests
     <Fact()> Public Sub DatabasesThatCannotServeGiveErrors()
         Assert.Contains("'Nowhere' does not exist", ErrorOf(Sub() rc.GetReport("Nowhere", "Invoices", "", "", ReportClient.ReportClient.EnumReportFormat.cyvetoReportFormatTXT)))
         Assert.Contains("'Off' is not enabled", ErrorOf(Sub() rc.GetDatabaseID("Off")))
+        Dim intAccess As Integer = Process.GetProcessesByName("MSACCESS").Length
         Assert.Contains("Error loading database in Microsoft Access", ErrorOf(Sub() rc.GetReport("Gone", "Invoices", "", "", ReportClient.ReportClient.EnumReportFormat.cyvetoReportFormatTXT)))
+        Pump(1000)
+        Assert.Equal(intAccess, Process.GetProcessesByName("MSACCESS").Length)
     End Sub
 
     <Fact()> Public Sub AccessCanBeRestartedClosedAndDriven()

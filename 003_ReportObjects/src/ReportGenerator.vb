@@ -102,6 +102,9 @@ Friend Class ReportGenerator
                     Or myReportSett.PostScriptOutputFile.ToString = "" Then
                     Throw New Exception("You must set up PDF settings before you can generate PDF reports")
                 End If
+                ' A file left by a run that failed after printing is removed, so the wait below
+                ' only takes this print's file.
+                DeleteFile(strTempPostScriptFileName)
 
                 Try
                     Application.DoEvents()
@@ -431,6 +434,8 @@ Friend Class ReportGenerator
             Catch ex As Exception
                 Dim strError As String = "Error loading database in Microsoft Access"
                 SendErrorEmail(strError, "Error")
+                ' No generator is made to close this Access later, so it is closed now.
+                KillAccess()
                 Throw New Exception(strError, ex)
             End Try
         Finally

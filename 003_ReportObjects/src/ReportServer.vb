@@ -71,9 +71,10 @@ Public Class ReportServer
     End Sub
 
     Public Shared Sub LogMessage(ByVal strMessage As String, ByVal EventLogEntryType As EventLogEntryType)
-        Dim log As New EventLog
-        log.Source = Loader.cyvetoReporterWindowsServiceName
-        log.WriteEntry(strMessage, EventLogEntryType)
+        Using log As New EventLog
+            log.Source = Loader.cyvetoReporterWindowsServiceName
+            log.WriteEntry(strMessage, EventLogEntryType)
+        End Using
     End Sub
 
     Private Function GetGenerator(ByVal strDatabaseName As String) As ReportGenerator

@@ -119,7 +119,7 @@ Public Class ReportService
             LogMessage(strMsg & " - " & NothingFound.Message, EventLogEntryType.Warning)
         End Try
 
-        If objJob.drDeviceName.Length > 0 Then
+        If Len(objJob.drDeviceName) > 0 Then
             Dim objPrinterSetup As New PrinterSettings
             Try
                 objPrinterSetup.SetDefaultPrinter(objJob)
@@ -161,7 +161,8 @@ Public Class ReportService
             'Shutdown access
             Dim objectServer As ReportObjects.ReportServer = Activator.GetObject(GetType(ReportObjects.ReportServer), "tcp://localhost:7985/ReportServer")
             objectServer.ShutDownAllAccessDatabases()
-        Catch
+        Catch ShutDownEx As Exception
+            LogMessage("Failed to shut down the databases - " & ShutDownEx.Message, EventLogEntryType.Error)
         End Try
 
         Try
@@ -177,9 +178,10 @@ Public Class ReportService
     End Sub
 
     Public Shared Sub LogMessage(ByVal strMessage As String, ByVal EventLogEntryType As EventLogEntryType)
-        Dim log As New System.Diagnostics.EventLog
-        log.Source = "CYVETO Access Reporter For IIS"
-        log.WriteEntry(strMessage, EventLogEntryType)
+        Using log As New System.Diagnostics.EventLog
+            log.Source = "CYVETO Access Reporter For IIS"
+            log.WriteEntry(strMessage, EventLogEntryType)
+        End Using
     End Sub
 
     Private Sub tmrStartup_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrStartup.Tick
