@@ -62,8 +62,9 @@ Public Class AdvancedColumnStylesHelper
 	''' and the rows in view show theirs again. Returns True when that happened.
 	''' </summary>
 	Friend Shared Function HideOnScroll(ByVal controls As Control(), ByVal dgGrid As DataGrid, ByRef intFirstRowTop As Integer) As Boolean
-		If dgGrid.GetCellBounds(0, 0).Y = intFirstRowTop Then Return False
-		intFirstRowTop = dgGrid.GetCellBounds(0, 0).Y
+		Dim intTop As Integer = dgGrid.GetCellBounds(0, 0).Y
+		If intTop = intFirstRowTop Then Return False
+		intFirstRowTop = intTop
 		For Each ctl As Control In controls
 			ctl.Visible = False
 		Next

@@ -17,7 +17,6 @@ Public Class DataGridCheckBoxColumnStyle
     ' Keep track of whether we are in edit mode
     Private InEdit As Boolean = False
 
-    Private _dataSource As DataTable
     Private _mappingName As String
     Private _firstRowTop As Integer = 0
 
@@ -25,7 +24,6 @@ Public Class DataGridCheckBoxColumnStyle
     Sub New(ByRef DataSource As DataTable, ByVal MappingName As String)
         MyBase.New()
 
-        _dataSource = DataSource
         _mappingName = MappingName
 
         Try

@@ -14,8 +14,6 @@ Public Class DataGridComboBoxColumnStyle
     ' in the column
     Private ComboBoxes() As DataGridComboBox
 
-    Private _dataSource As DataTable
-    Private _mappingName As String
     Private _itemsSource As DataTable
     Private _displayMember As String
     Private _firstRowTop As Integer = 0
@@ -36,8 +34,6 @@ Public Class DataGridComboBoxColumnStyle
     Sub New(ByRef DataSource As DataTable, ByRef ItemsSource As DataTable, ByVal DisplayMember As String, ByVal MappingName As String)
         MyBase.New()
 
-        _dataSource = DataSource
-        _mappingName = MappingName
         _itemsSource = ItemsSource
         _displayMember = DisplayMember
 
