@@ -6,7 +6,7 @@ Imports System.Text
 ''' </summary>
 Public Class CheckerManager
 
-    Public Event CheckerManagerAuctioned(ByVal sender As Object, ByVal e As Object)
+    Public Event CheckerManagerActioned(ByVal sender As Object, ByVal e As Object)
     Public Event CheckerManagerError(ByVal sender As Object, ByVal e As CheckerErrorErrorArgs)
 
     ''' <summary>
@@ -49,7 +49,7 @@ Public Class CheckerManager
             ElseIf TypeOf objChecker Is CheckerVBError Then
                 RaiseEvent CheckerManagerError(objChecker, New CheckerErrorErrorArgs(strMessage))
             Else
-                RaiseEvent CheckerManagerAuctioned(objChecker, EventArgs.Empty)
+                RaiseEvent CheckerManagerActioned(objChecker, EventArgs.Empty)
             End If
         Next
     End Sub

@@ -1,5 +1,4 @@
 Imports System.Threading
-Imports CYVETO.Registration
 
 ''' <summary>
 ''' Generates the access report
@@ -94,7 +93,6 @@ Friend Class ReportGenerator
             If enmReportFormat = Report.EnumReportFormat.cyvetoReportFormatPDF Then
                 Dim myReportSett As New ReportSetting
                 Dim strTempPostScriptFileName As String = myReportSett.PostScriptOutputFile
-                Dim blnDistillerComplete As Boolean
 
                 ' PDF output needs both a generation method and a temporary PostScript file name
                 ' from settings.
@@ -133,7 +131,7 @@ Friend Class ReportGenerator
                 ' throws after 60 seconds, polling every 100 ms.
                 WaitTillFileCompletes(strTempPostScriptFileName, 60)
                 Dim objPDFDist As New PDFDistiller
-                blnDistillerComplete = objPDFDist.FileToPDF(strTempPostScriptFileName, strReportPath, myReportSett.PDFGenerationMethod)
+                objPDFDist.FileToPDF(strTempPostScriptFileName, strReportPath, myReportSett.PDFGenerationMethod)
                 objPDFDist = Nothing
                 WaitTillFileCompletes(strReportPath, 60)
                 ' The temporary file is removed so the next PDF run cannot mistake it for its own
@@ -189,13 +187,13 @@ Friend Class ReportGenerator
     End Sub
 
     Public Sub CleanUpAccess()
-        Dim dblProgramSizeMB As Integer = 0
+        Dim intProgramSizeMB As Integer = 0
 
         Try
             Dim myProcess As Process = Process.GetProcessById(mintProcessID)
             ' Bytes are converted to whole megabytes, e.g. 300,000,000 bytes / 1,048,576 = 286.1,
             ' stored as 286. If the process lookup fails the size stays 0 and no restart happens.
-            dblProgramSizeMB = myProcess.WorkingSet / 1048576
+            intProgramSizeMB = myProcess.WorkingSet / 1048576
         Catch
             '// Try doing this later.
         End Try
@@ -204,7 +202,7 @@ Friend Class ReportGenerator
         Dim myReportDatabase As ReportDatabase = myReportSetting.GetDatabase(mstrDatabaseName)
 
         '// Closes the database if it goes over the maxium allowed memory
-        If dblProgramSizeMB > myReportDatabase.KillSize Then
+        If intProgramSizeMB > myReportDatabase.KillSize Then
             RestartAccess()
         End If
     End Sub
@@ -259,8 +257,8 @@ Friend Class ReportGenerator
                 End If
             Else
                 '// Open report in preview view
-                enumViewType = 2
-                If bolNeedToPrint Then enumViewType = 0
+                enumViewType = acViewPreview
+                If bolNeedToPrint Then enumViewType = acViewNormal
                 Try
                     Access.DoCmd.OpenReport(strReportName, enumViewType, , strFilter, acWindowNormal, strReportArgs)
                 Catch ex As System.Reflection.TargetParameterCountException
@@ -318,10 +316,9 @@ Friend Class ReportGenerator
         Dim strReportName As String = Report.GetReportFormatName(enmReportFormat)
         ' The result runs from the last "." up to but not including the final character, e.g.
         ' "Rich Text Format (*.rtf)": start 20, length 24 - 20 = 4, giving ".rtf".
-        Dim strExtensionStart As Int16 = InStrRev(strReportName, ".")
-        Dim strExtensionEnd As Int16 = Len(strReportName) - strExtensionStart
-        Dim strFileExtension As String = Mid(strReportName, strExtensionStart, strExtensionEnd)
-        Return strFileExtension
+        Dim intExtensionStart As Int16 = InStrRev(strReportName, ".")
+        Dim intExtensionLength As Int16 = Len(strReportName) - intExtensionStart
+        Return Mid(strReportName, intExtensionStart, intExtensionLength)
     End Function
 
     Private Sub DeleteFile(ByVal strFile As String)
@@ -496,8 +493,7 @@ Friend Class ReportGenerator
 
     Private Sub SendErrorEmail(ByVal strError As String, ByVal strEmailReason As String)
         Dim myReportSetting As New ReportSetting
-        Dim myReportDatabase As New ReportDatabase
-        myReportDatabase = myReportSetting.GetDatabase(DatabaseName)
+        Dim myReportDatabase As ReportDatabase = myReportSetting.GetDatabase(DatabaseName)
         Dim strBody As String = ""
 
         Select Case strEmailReason
@@ -539,7 +535,7 @@ Friend Class ReportGenerator
         End If
     End Sub
 
-    Private Sub Checker_CheckerManagerAuctioned(ByVal sender As Object, ByVal e As Object) Handles Checker.CheckerManagerAuctioned
+    Private Sub Checker_CheckerManagerActioned(ByVal sender As Object, ByVal e As Object) Handles Checker.CheckerManagerActioned
         Dim strError As String = "The '" & sender.ToString & "' checker found a Access window and resolved the situation"
         Select Case sender.ToString
             Case "ReportObjects.CheckerRunFirstTime"

@@ -25,7 +25,7 @@ Public Class ReportSetting
 
     Public Property PDFGenerationMethod() As PDFGenerationOptions
         Get
-            Return CType(ReadValue(Registry.LocalMachine, ProductKey, "PDFGenerationMethod", 0), PDFGenerationOptions)
+            Return CType(ReadValue(Registry.LocalMachine, ProductKey, "PDFGenerationMethod", PDFGenerationOptions.None), PDFGenerationOptions)
         End Get
         Set(ByVal Value As PDFGenerationOptions)
             WriteValue(Registry.LocalMachine, ProductKey, "PDFGenerationMethod", CInt(Value))
