@@ -18,13 +18,12 @@ Friend Class PerformanceTestReports
 	
 	'********************************************************************************
 	'run the selected report repeatedly and display progress to the calling form
-	Public Sub SetSystemResorces()
+	Public Sub RunReports()
 
         Dim tsTimeTaken As TimeSpan
         Dim tmStart As Date
 
         Dim lngLoop As Integer
-        Dim strResult As String
 
         tmStart = Now
 
@@ -35,7 +34,7 @@ Friend Class PerformanceTestReports
 
             Try
 
-                strResult = GetReport(mfrmParent.cboDatabaseName.Text, mfrmParent.txtReportName.Text, ReportClient.ReportClient.EnumReportFormat.cyvetoReportFormatHTML, mfrmParent.txtReportQueryString.Text)
+                GetReport(mfrmParent.cboDatabaseName.Text, mfrmParent.txtReportName.Text, ReportClient.ReportClient.EnumReportFormat.cyvetoReportFormatHTML, mfrmParent.txtReportQueryString.Text)
 
             Catch ex As Exception
 

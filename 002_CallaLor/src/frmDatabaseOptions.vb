@@ -38,7 +38,7 @@ Partial Friend Class frmDatabaseOptions
     Private Declare Function SHGetPathFromIDList Lib "shell32.dll" Alias "SHGetPathFromIDListA" (ByVal pidl As Integer, ByVal pszPath As String) As Integer
     Private Declare Function SHBrowseForFolder Lib "shell32.dll" Alias "SHBrowseForFolderA" (ByRef lpBrowseInfo As BROWSEINFO) As Integer
 
-    Private Sub frmOptions_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+    Private Sub frmDatabaseOptions_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 
         ' A new database has no stored entry yet, so nothing is loaded and the name stays editable
         ' until OK registers it.
@@ -285,7 +285,7 @@ Partial Friend Class frmDatabaseOptions
             ' are rejected and "5" is accepted.
             Dim lngChecklimit As Integer = 0
             Try
-                lngChecklimit = Convert.ToInt32(txtMaxLimit.Text.ToString())
+                lngChecklimit = Convert.ToInt32(txtMaxLimit.Text)
             Catch
             End Try
             If lngChecklimit < 5 Then
@@ -315,7 +315,7 @@ Partial Friend Class frmDatabaseOptions
     Private Sub CreateReportOutputFolder()
         Dim strPath As String
 
-        strPath = txtReportOutput.Text.ToString
+        strPath = txtReportOutput.Text
 
         ' An empty path is skipped, so no folder is created from a blank field.
         If strPath <> "" Then
@@ -400,7 +400,7 @@ Partial Friend Class frmDatabaseOptions
                 ' IsValidConfig has already parsed this same text successfully, so the 200
                 ' fallback is not reached from this path.
                 Try
-                    lngkillsize = Convert.ToInt32(txtMaxLimit.Text.ToString())
+                    lngkillsize = Convert.ToInt32(txtMaxLimit.Text)
                 Catch
                 End Try
 
@@ -567,7 +567,7 @@ Partial Friend Class frmDatabaseOptions
         dlgOpenFile.Title = "Select Report ADP/MDB"
         dlgOpenFile.ShowReadOnly = False
         dlgOpenFile.Filter = cyvetoOptionsReportDatabaseFileFilter
-        dlgOpenFile.FileName = txtReportDatabase.Text.ToString
+        dlgOpenFile.FileName = txtReportDatabase.Text
         dlgOpenFile.ShowDialog()
 
         ' FileName is preset from the current text, so cancelling the dialog writes back the same

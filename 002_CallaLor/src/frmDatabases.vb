@@ -1,7 +1,6 @@
 Imports System.Data.SqlClient
 
 Imports ReportObjects
-Imports ReportObjects.Schema
 
 
 Partial Public Class frmDatabases
@@ -78,7 +77,7 @@ Partial Public Class frmDatabases
     ''' A closed form cannot be shown again, so the field is cleared and the next New or Edit builds
     ''' a fresh window. The grid is then reloaded to reflect changes made there.
     ''' </summary>
-    Private Sub m_frmOptions_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_frmDatabaseOptions.Closed
+    Private Sub m_frmDatabaseOptions_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_frmDatabaseOptions.Closed
         m_frmDatabaseOptions = Nothing
         RefreshDatabases()
     End Sub

@@ -1,6 +1,5 @@
 Imports System.Threading
 Imports System.Runtime.InteropServices
-Imports CYVETO.Registration
 Imports System.Security.Permissions
 Imports ReportObjects
 
@@ -30,18 +29,18 @@ Public Class frmPerformanceTest
 
     Private Sub PerformanceTest_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim itemArray As ArrayList
-        Dim xrs As New ReportSetting()
+        Dim rs As New ReportSetting()
         Try
             ' If the database list cannot be read, the saved settings are never loaded, and Close
             ' leaves them as they are.
-            itemArray = xrs.GetDatabases()
+            itemArray = rs.GetDatabases()
         Catch ex As Exception
             MessageBox.Show("There was an error refreshing the databases", "Error!", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End Try
         'Generic test to see if we have set it up or this is first login or after update.
         cboDatabaseName.DataSource = itemArray
-        With xrs
+        With rs
             cboDatabaseName.Text = .PerformanceDatabase
             txtReportName.Text = .PerformanceReport
             txtReportQueryString.Text = .PerformanceReportQuery
@@ -51,9 +50,9 @@ Public Class frmPerformanceTest
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
-        Dim xrs As New ReportSetting()
+        Dim rs As New ReportSetting()
         If bolSettingsLoaded Then
-            With xrs
+            With rs
                 .PerformanceDatabase = cboDatabaseName.Text
                 .PerformanceReport = txtReportName.Text
                 .PerformanceReportQuery = txtReportQueryString.Text
@@ -93,7 +92,7 @@ Public Class frmPerformanceTest
         Dim objPerformanceTestReports As New PerformanceTestReports()
         With objPerformanceTestReports
             .Init(Me)
-            Dim objThreadStart As New ThreadStart(AddressOf objPerformanceTestReports.SetSystemResorces)
+            Dim objThreadStart As New ThreadStart(AddressOf objPerformanceTestReports.RunReports)
             objThreadReports = New Thread(objThreadStart)
             objThreadReports.Start()
         End With

@@ -200,8 +200,7 @@ Partial Friend Class frmServerManager
     End Sub
 
     Private Sub MenuItemEventViewer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemEventViewer.Click
-        Dim MyProcess As New Process
-        MyProcess = Process.Start(System.Environment.GetEnvironmentVariable("systemroot") & "\system32\eventvwr.msc", "/s")
+        Dim MyProcess As Process = Process.Start(System.Environment.GetEnvironmentVariable("systemroot") & "\system32\eventvwr.msc", "/s")
 
         ' The viewer runs on its own, so the form keeps repainting and its timers keep ticking; only
         ' the handle is released.
@@ -296,7 +295,6 @@ Partial Friend Class frmServerManager
             Dim i As Integer = 0
             Dim db As ReportObjects.ReportDatabase
             For i = 0 To cols.Count - 1
-                db = New ReportObjects.ReportDatabase
                 db = rs.GetDatabase(Convert.ToString(cols(i)))
 
                 ' And does not short-circuit, so IsValid runs for disabled databases too; only its
@@ -332,19 +330,19 @@ Partial Friend Class frmServerManager
     Private Sub CheckPrinter()
 
         Dim retdrv As PrinterSettings.aht_tagDeviceRec
-        Dim r As New ReportSetting
-        retdrv = r.PostScriptPrinter
+        Dim rs As New ReportSetting
+        retdrv = rs.PostScriptPrinter
 
         ' An empty stored printer falls back to the Windows default printer. If one is found, it
         ' is saved as the PostScriptPrinter setting.
         If retdrv.drDeviceName = ("") Then
 
-            Dim r2 As New PrinterSettings
+            Dim objPrinterSettings As New PrinterSettings
             Dim ret As Boolean = True
 
             'Attempt to retrieve valid printer set, settting to default one.
             Try
-                retdrv = r2.GetDefaultPrinter()
+                retdrv = objPrinterSettings.GetDefaultPrinter()
                 If retdrv.drDeviceName = "" Then
                     ret = False
                 End If
@@ -368,7 +366,7 @@ Partial Friend Class frmServerManager
                 End If
             Else
                 'Found the default printer
-                r.PostScriptPrinter = retdrv
+                rs.PostScriptPrinter = retdrv
             End If
         End If
     End Sub
@@ -485,8 +483,7 @@ Partial Friend Class frmServerManager
 
             ' Only failures outside the inner Try get here, such as building the controller. Every
             ' error number takes Case Else, which tries to stop the service.
-            Dim excepErrno As Integer = Err.Number
-            Select Case excepErrno
+            Select Case Err.Number
 
                 Case Else 'Make sure the service is stopped
 
