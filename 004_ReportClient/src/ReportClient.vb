@@ -22,14 +22,14 @@ Public Class ReportClient
     Public Sub New(ByVal strDestinationComputer As String)
         'See if it's already registered
         Dim boolFound As Boolean = False
-        Dim i As Long
+        Dim i As Integer
         ' Registration is process-wide, so only the first constructor's destination takes effect;
         ' later instances reuse that URL whatever computer they name.
         Dim arrEntries As WellKnownClientTypeEntry() = RemotingConfiguration.GetRegisteredWellKnownClientTypes
 
         For i = arrEntries.GetLowerBound(0) To arrEntries.GetUpperBound(0)
 
-            If arrEntries(CInt(i)).TypeName = _
+            If arrEntries(i).TypeName = _
                (GetType(ReportObjects.ReportServer)).ToString Then
                 boolFound = True
             End If

@@ -109,20 +109,20 @@ Public Class ReportService
     Private mTcp As TcpChannel
 
     Protected Overrides Sub OnStart(ByVal args() As String)
-        Dim objJob As PrinterSettings.aht_tagDeviceRec
+        Dim drDevice As PrinterSettings.aht_tagDeviceRec
         Dim objReportSetting As New ReportSetting
 
         Try
-            objJob = objReportSetting.PostScriptPrinter
+            drDevice = objReportSetting.PostScriptPrinter
         Catch NothingFound As Exception
             Dim strMsg As String = "The Default printer has not been configured."
             LogMessage(strMsg & " - " & NothingFound.Message, EventLogEntryType.Warning)
         End Try
 
-        If Len(objJob.drDeviceName) > 0 Then
+        If Len(drDevice.drDeviceName) > 0 Then
             Dim objPrinterSetup As New PrinterSettings
             Try
-                objPrinterSetup.SetDefaultPrinter(objJob)
+                objPrinterSetup.SetDefaultPrinter(drDevice)
             Catch ComEr As Exception
                 LogMessage("Could not set the default printer - " & ComEr.Message, EventLogEntryType.Warning)
             End Try
@@ -196,10 +196,10 @@ Public Class ReportService
             Exit Sub
         End Try
 
-        Dim objAccess As ReportObjects.ReportServer
+        Dim objectServer As ReportObjects.ReportServer
 
         Try
-            objAccess = Activator.GetObject(GetType(ReportObjects.ReportServer), "tcp://localhost:7985/ReportServer")
+            objectServer = Activator.GetObject(GetType(ReportObjects.ReportServer), "tcp://localhost:7985/ReportServer")
         Catch GetAccessEx As Exception
             LogMessage("There was an error contacting the report server. please Re-Start the service - " & Err.Description, EventLogEntryType.Error)
         End Try
@@ -208,7 +208,7 @@ Public Class ReportService
         Dim index As Integer = 0
         For index = 0 To colList.Count - 1
             Try
-                objAccess.GetReportCount(Convert.ToString(colList.Item(index)))
+                objectServer.GetReportCount(Convert.ToString(colList.Item(index)))
             Catch
             End Try
         Next
