@@ -78,11 +78,10 @@ Public Class DataGridComboBoxColumnStyle
 
 
     Protected Overrides Function Commit(ByVal DataSource As System.Windows.Forms.CurrencyManager, ByVal RowNum As Integer) As Boolean
-        Dim visibleNode As Boolean = True
         ' Only a visible combo box, meaning the row being edited or, with ShowAll, any shown row, is
         ' saved; without ShowAll it is then hidden.
         AddComboBoxes(RowNum)
-        If ComboBoxes(RowNum).Visible = visibleNode Then
+        If ComboBoxes(RowNum).Visible Then
             EndEdit()
             ' The display text is stored rather than a value member, and Edit matches items by
             ' that same text, written through the CurrencyManager to the row that the grid shows.
@@ -161,14 +160,13 @@ Public Class DataGridComboBoxColumnStyle
     End Sub
 
     Protected Overrides Sub Paint(ByVal g As System.Drawing.Graphics, ByVal Bounds As System.Drawing.Rectangle, ByVal Source As System.Windows.Forms.CurrencyManager, ByVal RowNum As Integer, ByVal AlignToRight As Boolean)
-        Dim visibleNode As Boolean = True
-        If ShowAll = visibleNode Then
+        If ShowAll Then
             ' After a scroll every combo box is hidden and placed again as its row is painted.
             If AdvancedColumnStylesHelper.HideOnScroll(ComboBoxes, DataGridTableStyle.DataGrid, _firstRowTop) Then FirstCall = True
             'first time each column creation shows empty rect not reflecting the content because at this stage
             'the controls aren't instantiated (combo box first call). Later first call doesn't happend because the rect is alredy instantiated 
             'from data source.
-            If FirstCall = visibleNode Then
+            If FirstCall Then
                 'rectangle instantiation - otherwise only refesh empty rect
                 Edit(Source, RowNum, Bounds, True)
             End If
