@@ -7,6 +7,6 @@ set -eu
 cd "$(dirname "$0")"
 dotnet build ReportServer.sln -v q -nologo >/dev/null
 export MONO_IOMAP=all systemroot="$PWD/stubs" MONO_EVENTLOG_TYPE="${MONO_EVENTLOG_TYPE:-local:$HOME/.mono/eventlog}"
-mono stubs/ServiceController/bin/Debug/net48/ServiceController.exe create "CYVETO Access Reporter For IIS" 005_ReportHost/src/bin/Debug/net48/ReportHost.exe
+mono stubs/ServiceController/bin/Debug/net48/ServiceController.exe create "CYVETO Access Reporter For IIS" ReportHost/src/bin/Debug/net48/ReportHost.exe
 mono stubs/AddPrinter/bin/Debug/net48/AddPrinter.exe "PostScript Printer" "${POSTSCRIPT_FILE:-$HOME/report.ps}"
-exec mono 002_CallaLor/src/bin/Debug/net48/CallaLor.exe "$@"
+exec mono CallaLor/src/bin/Debug/net48/CallaLor.exe "$@"
