@@ -19,9 +19,10 @@ Public Class AdobeDistiller
             bolSuccessful = True
             pdfDist.FileToPDF(strInputFile, strOutputFile, strJobOptions)
             Dim dteStart As System.DateTime = System.DateTime.Now
+            Dim intWait As Integer = 60
             ' Stops when OnJobDone or OnJobFail clears bolWorking, or after 60 seconds, polling
             ' every 100 ms; a job still running then has failed.
-            While (bolWorking And dteStart.AddSeconds(60) > System.DateTime.Now)
+            While (bolWorking And dteStart.AddSeconds(intWait) > System.DateTime.Now)
                 System.Threading.Thread.Sleep(100)
             End While
             If bolWorking Then bolSuccessful = False
